@@ -47,6 +47,7 @@ Public Class frmDataupdate
         objDB.ExecuteImmediate(" if not exists(Select * from Sys_Phuongthucthanhtoan) " & _
         " Insert into Sys_PhuongthucThanhToan(LanThanhToan,NoiDungThanhToan,NgayThanhToan) " & _
         " values(N'Kế tiếp',N'Thanh toán hợp đồng','" & Me.MDY(Now) & "')", SQLDMO.SQLDMO_EXEC_TYPE.SQLDMOExec_ContinueOnError)
+        Thutuc_ChuyenNamLamViec(objDB)
         myProgress.Close()
         MsgBox("Hoàn tất!")
     End Sub
