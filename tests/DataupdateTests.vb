@@ -1,4 +1,4 @@
-'' Khaibao's settings and temp files are shared by all tests, so they run one at a time. Mono's
+' Khaibao's settings and temp files are shared by all tests, so they run one at a time. Mono's
 ' MONO_IOMAP maps sTempPath to C:/temp under the working folder, but creates no folder, so the
 ' tests make it there, as the start command does.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
