@@ -25,6 +25,7 @@ Public Class KhaibaoTests
         Directory.CreateDirectory("C:/temp")
         sServer = "ServerName" : sUID = "sa" : sPwd = "p"
         sOutPutFile = sTempPath & "quote_report.txt"
+        File.Delete(sOutPutFile)
         File.WriteAllText(sTempPath & "quote.sql", "select 1")
         ThucthiSQLFile(sTempPath & "quote.sql", "Ke""Toan")
         Assert.Equal("osql: server ServerName, login sa, database Ke""Toan", File.ReadAllLines(sOutPutFile)(0))
