@@ -79,6 +79,8 @@ Module ChuyennamLamViec
                 write.WriteLine("set @PS_KhauHao_DuocChon='BK_PS_KhauHao_' + cast(@NamDuocChon as varchar(4))")
                 write.WriteLine("set @PS_CongNoHoaDon_DuocChon='BK_PS_CongNoHoaDon_' + cast(@NamDuocChon as varchar(4))")
                 write.WriteLine("set @PS_ThanhToanHoaDon_DuocChon='BK_PS_ThanhToanHoaDon_' + cast(@NamDuocChon as varchar(4))")
+                write.WriteLine("set @PS_CongNoHoaDon_PhaiTra_DuocChon='BK_PS_CongNoHoaDon_PhaiTra_' + cast(@NamDuocChon as varchar(4))")
+                write.WriteLine("set @PS_ThanhToanHoaDon_PhaiTra_DuocChon='BK_PS_ThanhToanHoaDon_PhaiTra_' + cast(@NamDuocChon as varchar(4))")
                 write.WriteLine("set @Sys_KhoaSo_DuocChon='BK_Sys_KhoaSo_' + cast(@NamDuocChon as varchar(4))")
                 write.WriteLine("set @GT_GiaThanhSanPham_DuocChon='BK_GT_GiaThanhSanPham_' + cast(@NamDuocChon as varchar(4))")
                 write.WriteLine("set @GT_GiaThanhVuViec_DuocChon='BK_GT_GiaThanhVuViec_' + cast(@NamDuocChon as varchar(4))")
@@ -143,6 +145,9 @@ Module ChuyennamLamViec
                 ' same order.
                 write.WriteLine("set @Sql='Insert into DM_TaiKhoan Select * from '+  @DM_TaiKhoan_DuocChon  + ' where Sohieu not in (Select SoHieu from DM_TaiKhoan)'")
                 write.WriteLine("exec(@Sql)")
+                ' @@ERROR holds only the last statement's error, so the insert is checked before the
+                ' statements that follow it.
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='Delete from DM_TaiKhoan where Sohieu not in (Select SoHieu from ' + @DM_TaiKhoan_DuocChon + ')'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("if @@ERROR!=0 ")
@@ -154,6 +159,9 @@ Module ChuyennamLamViec
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@PS_ChiTiet_DuocChon)")
                 write.WriteLine("            begin")
+                ' PS_ChiTiet is emptied first, so only the chosen year's rows stand in it.
+                write.WriteLine("set @Sql='Delete from PS_Chitiet'")
+                write.WriteLine("exec(@Sql)")
                 ' The live and backup tables both lose their STT identity column, so SELECT *
                 ' lines up column for column. An identity column cannot take explicit values
                 ' without IDENTITY_INSERT. The primary key is dropped first because a column
@@ -166,6 +174,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into PS_Chitiet select * from '+  @PS_ChiTiet_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 ' Adding STT back as IDENTITY numbers the rows again from 1 in insert order.
                 ' For example, rows that had STT 40, 41 and 97 become 1, 2 and 3. The backup
                 ' table gets STT back too, so the same year can be moved into again later.
@@ -183,8 +192,10 @@ Module ChuyennamLamViec
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@PS_BangKeGTGT_DuocChon)")
                 write.WriteLine("begin")
-                ' Same drop, insert and re-add pattern as PS_ChiTiet, keyed on STT and the
+                ' Same delete, drop, insert and re-add pattern as PS_ChiTiet, keyed on STT and the
                 ' PK_PS_BangKeHoaDon constraint. Both sides get new numbering.
+                write.WriteLine("set @Sql='Delete from PS_BangKeGTGT'")
+                write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE PS_BangKeGTGT drop constraint PK_PS_BangKeHoaDon'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE PS_BangKeGTGT drop column STT'")
@@ -193,10 +204,16 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into PS_BangKeGTGT select * from '+  @PS_BangKeGTGT_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table PS_BangKeGTGT add STT  bigint IDENTITY Constraint PK_PS_BangKeHoaDon Primary key'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @PS_BangKeGTGT_DuocChon + ' add STT  bigint IDENTITY'")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 ")
+                write.WriteLine("begin")
+                write.WriteLine("rollback tran")
+                write.WriteLine("Return")
+                write.WriteLine("End")
                 write.WriteLine("End")
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@TL_BangLuong_DuocChon)")
@@ -216,6 +233,8 @@ Module ChuyennamLamViec
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@TL_ChamCong_DuocChon)")
                 write.WriteLine("            begin")
+                write.WriteLine("set @Sql='Delete from TL_ChamCong'")
+                write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE TL_ChamCong drop constraint PK_TL_ChamCong'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE TL_ChamCong drop column ID'")
@@ -224,6 +243,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into TL_ChamCong select * from '+  @TL_ChamCong_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table TL_ChamCong add ID  bigint IDENTITY Constraint PK_TL_ChamCong Primary key'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @TL_ChamCong_DuocChon + ' add ID  bigint IDENTITY'")
@@ -276,6 +296,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into PS_CongNoHoaDon Select * from ' +  @PS_CongNoHoaDon_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table PS_CongNoHoaDon add ID  bigint IDENTITY'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @PS_CongNoHoaDon_DuocChon + ' add ID  bigint IDENTITY'")
@@ -310,6 +331,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into PS_CongNoHoaDon_PhaiTra Select * from ' +  @PS_CongNoHoaDon_PhaiTra_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table PS_CongNoHoaDon_PhaiTra add ID  bigint IDENTITY'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @PS_CongNoHoaDon_PhaiTra_DuocChon + ' add ID  bigint IDENTITY'")
@@ -336,6 +358,8 @@ Module ChuyennamLamViec
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@GT_GiaThanhVuViec_DuocChon)")
                 write.WriteLine("            begin")
+                write.WriteLine("set @Sql='Delete from GT_GiaThanhVuViec'")
+                write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE GT_GiaThanhVuViec drop constraint PK_GT_GiaThanhVuViec'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE GT_GiaThanhVuViec drop column ID'")
@@ -344,6 +368,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into GT_GiaThanhVuViec select * from '+  @GT_GiaThanhVuViec_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table GT_GiaThanhVuViec add ID  bigint IDENTITY Constraint PK_GT_GiaThanhVuViec Primary key'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @GT_GiaThanhVuViec_DuocChon + ' add ID  bigint IDENTITY'")
@@ -357,6 +382,8 @@ Module ChuyennamLamViec
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@GT_GiaThanhSanPham_DuocChon)")
                 write.WriteLine("            begin")
+                write.WriteLine("set @Sql='Delete from GT_GiaThanhSanPham'")
+                write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE GT_GiaThanhSanPham drop constraint PK_GT_GiaThanhSanPham'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE GT_GiaThanhSanPham drop column ID'")
@@ -365,6 +392,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into GT_GiaThanhSanPham select * from '+  @GT_GiaThanhSanPham_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table GT_GiaThanhSanPham add ID  bigint IDENTITY Constraint PK_GT_GiaThanhSanPham Primary key'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @GT_GiaThanhSanPham_DuocChon + ' add ID  bigint IDENTITY'")
@@ -378,6 +406,8 @@ Module ChuyennamLamViec
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@TK_GiaVonTonghop_DuocChon)")
                 write.WriteLine("            begin")
+                write.WriteLine("set @Sql='Delete from TK_GiaVonTonghop'")
+                write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE TK_GiaVonTonghop drop constraint PK_TK_GiaVonTonghop'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE TK_GiaVonTonghop drop column ID'")
@@ -386,6 +416,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into TK_GiaVonTonghop select * from '+  @TK_GiaVonTonghop_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table TK_GiaVonTonghop add ID  bigint IDENTITY Constraint PK_TK_GiaVonTonghop Primary key'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @TK_GiaVonTonghop_DuocChon + ' add ID  bigint IDENTITY'")
@@ -399,6 +430,8 @@ Module ChuyennamLamViec
 
                 write.WriteLine("if exists(Select * from sysobjects where name=@TK_GiaVonTheokho_DuocChon)")
                 write.WriteLine("            begin")
+                write.WriteLine("set @Sql='Delete from TK_GiaVonTheokho'")
+                write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE TK_GiaVonTheokho drop constraint PK_TK_GiaVonTheokho'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='ALTER TABLE TK_GiaVonTheokho drop column ID'")
@@ -407,6 +440,7 @@ Module ChuyennamLamViec
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='Insert into TK_GiaVonTheokho select * from '+  @TK_GiaVonTheokho_DuocChon")
                 write.WriteLine("exec(@Sql)")
+                write.WriteLine("if @@ERROR!=0 begin rollback tran Return End")
                 write.WriteLine("set @Sql='alter table TK_GiaVonTheokho add ID  bigint IDENTITY Constraint PK_TK_GiaVonTheokho Primary key'")
                 write.WriteLine("exec(@Sql)")
                 write.WriteLine("set @Sql='alter table ' + @TK_GiaVonTheokho_DuocChon + ' add ID  bigint IDENTITY'")

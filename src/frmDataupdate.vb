@@ -33,23 +33,30 @@ Public Class frmDataupdate
     Dim mythreadstart As ThreadStart
     Dim myThread As Thread
     Private Sub btnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate.Click
-        ' Errors skip to the next statement, so the dialog still closes and completion still
-        ' shows.
-        On Error Resume Next
         mythreadstart = New ThreadStart(AddressOf Me.GetStart)
         myThread = New Thread(mythreadstart)
         ' Dialog shows modally on its own thread so this handler keeps running.
         myThread.Start()
         System.Threading.Thread.Sleep(0)
-        Dim objDB As SQLDMO.Database
-        objDB = objServer.Databases.Item(sDatabase)
-        ' Runs only on an empty table, so repeated clicks add at most one default row.
-        objDB.ExecuteImmediate(" if not exists(Select * from Sys_Phuongthucthanhtoan) " & _
-        " Insert into Sys_PhuongthucThanhToan(LanThanhToan,NoiDungThanhToan,NgayThanhToan) " & _
-        " values(N'Kế tiếp',N'Thanh toán hợp đồng','" & Me.MDY(Now) & "')", SQLDMO.SQLDMO_EXEC_TYPE.SQLDMOExec_ContinueOnError)
-        Thutuc_ChuyenNamLamViec(objDB)
-        myProgress.Close()
-        MsgBox("Hoàn tất!")
+        ' An error ends the work, and its message shows in place of the completion message.
+        Dim sThongBao As String = "Hoàn tất!"
+        Try
+            Dim objDB As SQLDMO.Database
+            objDB = objServer.Databases.Item(sDatabase)
+            ' Runs only on an empty table, so repeated clicks add at most one default row.
+            objDB.ExecuteImmediate(" if not exists(Select * from Sys_Phuongthucthanhtoan) " & _
+            " Insert into Sys_PhuongthucThanhToan(LanThanhToan,NoiDungThanhToan,NgayThanhToan) " & _
+            " values(N'Kế tiếp',N'Thanh toán hợp đồng','" & Me.MDY(Now) & "')", SQLDMO.SQLDMO_EXEC_TYPE.SQLDMOExec_ContinueOnError)
+            Thutuc_ChuyenNamLamViec(objDB)
+        Catch ex As Exception
+            sThongBao = ex.Message
+        End Try
+        ' The dialog is closed on its own thread, once it shows.
+        Do Until myProgress.Visible Or Not myThread.IsAlive
+            Thread.Sleep(10)
+        Loop
+        myProgress.Invoke(New MethodInvoker(AddressOf myProgress.Close))
+        MsgBox(sThongBao)
     End Sub
 
     Public Function MDY(ByVal dteNgay As Date) As String
@@ -58,9 +65,7 @@ Public Class frmDataupdate
         Dim cNgay As String = dteNgay.Day.ToString
         Dim cThang As String = dteNgay.Month.ToString
         Dim cNam As String = dteNgay.Year.ToString
-        ' Year is the third "/"-separated piece of the culture-formatted date text; 5 March gives
-        ' "3/5/" then that piece.
-        Return cThang & cKyHieu & cNgay & cKyHieu & dteNgay.ToString.Split(cKyHieu).GetValue(2)
+        Return cThang & cKyHieu & cNgay & cKyHieu & cNam
     End Function
 
 #End Region

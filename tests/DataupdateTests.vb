@@ -43,12 +43,29 @@ Public Class ChuyennamLamViecTests
         Assert.Equal("osql: server ServerName, login sa, database Ke]Toan", report(0))
         Assert.Equal("use [Ke]]Toan]", report(1))
         Assert.Contains("create proc sp_TruyenDuLieuNamDuocChon ", report)
+        ' Every backup table's name is set, each live table is emptied before a backup's rows go
+        ' in, and each insert is checked for an error at once.
+        For i As Integer = 0 To report.Length - 1
+            Dim sName As String = Regex.Match(report(i), "^declare (@\w+_DuocChon)").Groups(1).Value
+            If sName <> "" Then Assert.Contains(report, Function(l) l.StartsWith("set " & sName & "="))
+            Dim sTable As String = Regex.Match(report(i), "^set @Sql='Insert into (\w+) select \* from", RegexOptions.IgnoreCase).Groups(1).Value
+            If sTable = "" Then Continue For
+            Assert.StartsWith("if @@ERROR!=0", report(i + 2))
+            If sTable <> "DM_TaiKhoan" Then Assert.Contains(report.Take(i), Function(l) Regex.IsMatch(l, "^set @Sql='(Delete from|Truncate Table) " & sTable & "'$", RegexOptions.IgnoreCase))
+        Next
     End Sub
 End Class
 
 Public Class frmDataupdateTests
     <Fact>
     Public Sub MDYPutsTheMonthFirst()
-        Assert.StartsWith("3/5/", New frmDataupdate().MDY(New Date(2026, 3, 5)))
+        ' The text is the same whatever separator the culture's dates use.
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal("3/5/2026", New frmDataupdate().MDY(New Date(2026, 3, 5)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+        End Try
     End Sub
 End Class
