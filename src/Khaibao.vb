@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Module Khaibao
-    Public objServer As SQLDMO.SQLServer = New SQLDMO.SQLServerClass
+    Public objServer As SQLDMO.SQLServer = New SQLDMO.SQLServer
     Public strBackupDevice As String
     Public strAppPath As String
     Public sNgonNgu As String

@@ -15,10 +15,6 @@ Namespace SQLDMO
         End Sub
     End Class
 
-    Public Class SQLServerClass
-        Inherits SQLServer
-    End Class
-
     Public Class Databases
         Public Function Item(ByVal Name As String) As Database
             Return New Database(Name)

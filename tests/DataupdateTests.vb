@@ -38,7 +38,7 @@ Public Class ChuyennamLamViecTests
         Directory.CreateDirectory("C:/temp")
         sServer = "ServerName" : sUID = "sa" : sPwd = "p"
         File.Delete(sTempPath & "sp_TruyenDuLieunamDuocChon_report.txt")
-        Thutuc_ChuyenNamLamViec(New SQLDMO.SQLServerClass().Databases.Item("Ke]Toan"))
+        Thutuc_ChuyenNamLamViec(New SQLDMO.SQLServer().Databases.Item("Ke]Toan"))
         Dim report As String() = File.ReadAllLines(sOutPutFile)
         Assert.Equal("osql: server ServerName, login sa, database Ke]Toan", report(0))
         Assert.Equal("use [Ke]]Toan]", report(1))
