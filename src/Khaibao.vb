@@ -45,12 +45,12 @@ Module Khaibao
         Return """" & Replace(sValue, """", "\""") & """"
     End Function
     Public Sub ThucthiSQLFile(ByVal sSQLFile As String, ByVal sDatabaseName As String)
-        Dim completePath As String
+        Dim sCommandLine As String
         Try
-            completePath = "osql -S " & QuoteArg(sServer) & " -U " & QuoteArg(sUID) & " -P " & QuoteArg(sPwd) & " -d " & QuoteArg(sDatabaseName) & " -i " & QuoteArg(sSQLFile) & " -o" & QuoteArg(sOutPutFile)
+            sCommandLine = "osql -S " & QuoteArg(sServer) & " -U " & QuoteArg(sUID) & " -P " & QuoteArg(sPwd) & " -d " & QuoteArg(sDatabaseName) & " -i " & QuoteArg(sSQLFile) & " -o" & QuoteArg(sOutPutFile)
             ' Blocks with a hidden window until osql exits. Errors only show a message box and
             ' never reach the caller.
-            Shell(completePath, AppWinStyle.Hide, True)
+            Shell(sCommandLine, AppWinStyle.Hide, True)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
